@@ -24,7 +24,7 @@ Public Module ModMain
             If Not Directory.Exists(MsiDir) Then
                 Directory.CreateDirectory(MsiDir)
             End If
-            InstallPath = Registry.GetValue("HKEY_LOCAL_Machine\Software\CysaVia\nxeeZee", "installpath", "")
+            InstallPath = Registry.GetValue("HKEY_LOCAL_MACHINE\Software\CysaVia\nxeeZee", "installpath", "")
 
             InstallPath = Path.Combine(InstallPath, "Common")
 
