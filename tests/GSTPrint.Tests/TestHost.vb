@@ -10,7 +10,7 @@ Imports Mono.Data.Sqlite
 Friend Module TestHost
     Friend ReadOnly BinDir As String = Path.GetDirectoryName(GetType(TestHost).Assembly.Location)
     Friend ReadOnly StubsDir As String = FindStubs()
-    ''' <summary>Captions of the message boxes that CloseBoxes closed.</summary>
+    ''' <summary>Captions of the message boxes that ShowForm closed.</summary>
     Friend ReadOnly Captions As New List(Of String)
 
     Private Function FindStubs() As String
