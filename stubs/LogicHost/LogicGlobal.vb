@@ -18,9 +18,10 @@ Namespace Logic.NET.Global
         Friend VarSaleInvoiceSeries As String
         Private VarSettings As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
         Private VarDataPath As String
+        ' The folder of Logic.VB.Main.dll, where LogicHost.ini lies.
+        Private Shared ReadOnly VarFolder As String = Path.GetDirectoryName(GetType(ClassLOGICGlobal).Assembly.Location)
 
         Public Sub New()
-            Dim VarFolder As String = Path.GetDirectoryName(GetType(ClassLOGICGlobal).Assembly.Location)
             For Each VarLine As String In File.ReadAllLines(Path.Combine(VarFolder, "LogicHost.ini"))
                 If VarLine.Contains("=") Then VarSettings(VarLine.Split("="c)(0).Trim) = VarLine.Substring(VarLine.IndexOf("="c) + 1).Trim
             Next
@@ -36,7 +37,7 @@ Namespace Logic.NET.Global
 
         ''' <summary>Takes the data folder from the settings; a relative one lies beside the settings.</summary>
         Public Sub DataPath(ByVal paraServer As String, ByVal paraPath As String)
-            VarDataPath = Path.Combine(Path.GetDirectoryName(GetType(ClassLOGICGlobal).Assembly.Location), VarSettings("DataPath"))
+            VarDataPath = Path.Combine(VarFolder, VarSettings("DataPath"))
         End Sub
 
         ''' <summary>Opens the company's database file in the data folder and takes the branch.</summary>
