@@ -90,6 +90,7 @@ Public Module ModMain
 
 
             Catch ex As Exception
+                MsgBox(ex.Message, MsgBoxStyle.Critical, "Error")
                 Application.Exit()
             End Try
 
@@ -146,7 +147,7 @@ Public Module ModMain
                 If Path.GetExtension(fName) = ".xml" Then
                     Dim Orgin = Application.ExecutablePath
                     Dim dest = Path.Combine(printpath, Path.GetFileNameWithoutExtension(fName) + ".exe")
-                    File.Copy(Orgin, dest)
+                    File.Copy(Orgin, dest, True)
                 End If
             Next
 

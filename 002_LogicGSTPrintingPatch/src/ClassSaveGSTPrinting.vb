@@ -110,7 +110,7 @@ Public Class ClassSaveGSTPrinting
                                                 If FieldCode.ColumnName.Trim.ToUpper = "Rpt_Code".ToUpper Then
                                                     .SetFieldValue(FieldCode.ColumnName, IntNewSerCd)
                                                 ElseIf FieldCode.ColumnName.Trim.ToUpper = "Rpt_Columns_Code".ToUpper Then
-                                                    DLngRDFCode = Val(.ExecuteScaler("Select Rpt_Columns_Code From RptColumns  WHERE Rpt_Category ='SALE' AND DEFA_NAME = '" & CStr(DR_ReqColumns("DEFA_NAME") & "") & "'") & "")
+                                                    DLngRDFCode = Val(.ExecuteScaler("Select Rpt_Columns_Code From RptColumns  WHERE Rpt_Category ='SALE' AND DEFA_NAME = '" & CStr(DR_ReqColumns("DEFA_NAME") & "").Replace("'", "''") & "'") & "")
                                                     If DLngRDFCode > 0 Then
                                                         .SetFieldValue(FieldCode.ColumnName, DLngRDFCode)
                                                     Else
@@ -137,14 +137,14 @@ Public Class ClassSaveGSTPrinting
                             If drs_ReqColumns IsNot Nothing AndAlso drs_ReqColumns.Length > 0 Then
                                 DT_HeadFootCol = drs_ReqColumns.CopyToDataTable()
                                 For Each DR_HeadFootCol In DT_HeadFootCol.Rows
-                                    TmpIDColumn = "SELECT Field_Code FROM RptHFColumns  WHERE Rpt_Category ='" & DR_HeadFootCol("Rpt_Category") & "' AND Field_Name = '" & DR_HeadFootCol("Field_Name") & "'"
+                                    TmpIDColumn = "SELECT Field_Code FROM RptHFColumns  WHERE Rpt_Category ='" & CStr(DR_HeadFootCol("Rpt_Category") & "").Replace("'", "''") & "' AND Field_Name = '" & CStr(DR_HeadFootCol("Field_Name") & "").Replace("'", "''") & "'"
                                     TmpFieldCode = Val(.ExecuteScaler(TmpIDColumn) & "")
                                     If TmpFieldCode > 0 Then
                                         ' The key is the looked-up field code plus the new
                                         ' layout code, so a row with that key is edited rather
                                         ' than added twice.
                                         .InsertOrEditRecord("RptHeadfootcols", "WHERE Field_Code = " & CInt(TmpFieldCode) & " AND Rpt_Code = " & CInt(IntNewSerCd))
-                                        .SetFieldValue("Field_Code", DR_HeadFootCol("Field_Code"))
+                                        .SetFieldValue("Field_Code", TmpFieldCode)
                                         .SetFieldValue("Rpt_Code", IntNewSerCd)
                                         .SetFieldValue("Field_Len", DR_HeadFootCol("Field_Len"))
                                         .SetFieldValue("Field_Dec", DR_HeadFootCol("Field_Dec"))

@@ -55,6 +55,23 @@ Public Class LauncherTests
         End Try
     End Sub
 
+    ''' <summary>A patch file that cannot be copied into Common stops the run at an error message.</summary>
+    <Fact>
+    Public Sub LauncherReportsAFailedInstall()
+        Dim VarHost As String = Install()
+        ' A folder stands where the patch's config goes; Mono copies into a folder, so it holds one more of that name.
+        Directory.CreateDirectory(Path.Combine(VarHost, "Common", "Logic.GSTPrintingPatch.exe.config", "Logic.GSTPrintingPatch.exe.config"))
+        Dim VarServer As Process = Start("python3", {Path.Combine(StubsDir, "downloads.py"), "0"})
+        Try
+            Dim VarRun As Process = RunLauncher(CopyLauncher("GSTSaleBill"), VarHost, VarServer)
+            Assert.True(WaitForWindow("Error"))
+            VarRun.Kill()
+            Assert.True(File.Exists(Path.Combine(VarHost, "Common", "GST_PrintConfig.xml")))
+        Finally
+            VarServer.Kill()
+        End Try
+    End Sub
+
     ''' <summary>An outdated host, and a download that fails, each stop the run at their message.</summary>
     <Theory>
     <InlineData(True, "GST Patch")>

@@ -45,6 +45,7 @@ Public Class PatchFormTests
         Assert.Equal({"Done"}, Captions)
         Assert.Equal({"10|GST SALE BILL|SALE-PRIN|A4|1|72"}, Rows(VarDb, "SELECT Rpt_Code, Rpt_Name, Rpt_Category, General_1, Number, Page_Length FROM Rpt_Cfg WHERE Rpt_Code > 9"))
         Assert.Equal({"1|ITEM_NAME|30", "4|HSN_CODE|8", "2|QTY|6", "5|CGST_AMT|10", "6|SGST_AMT|10", "7|IGST_AMT|10"}, Rows(VarDb, "SELECT Rpt_Columns_Code, DEFA_NAME, Col_Width FROM RptRequiredColumns WHERE Rpt_Code = 10 ORDER BY COLUMN_CODE"))
+        ' The layout's head/foot codes 21 to 23 are stored under the local codes 1 to 3.
         Assert.Equal({"1|10|0", "2|10|0", "3|15|0"}, Rows(VarDb, "SELECT Field_Code, Field_Len, Field_Dec FROM RptHeadfootcols WHERE Rpt_Code = 10 ORDER BY Field_Code"))
         Assert.Equal({"1|DISCOUNT|SP DISCOUNT|FREE SCHEME|SCHEME|CGST|SGST", "2|DISCOUNT|SP DISCOUNT|FREE SCHEME|SCHEME||IGST"}, Rows(VarDb, "SELECT TaxRegCode, Commission_As, RDF_As, Scheme_Unit_As, Scheme_Rs_As, Tax1_As, Tax3_As FROM Foot_Total_Details WHERE Series_Code = 10 ORDER BY TaxRegCode"))
         Assert.Equal({"1|10|9,10", "2|9| ", "3|10| "}, Rows(VarDb, "SELECT Rpt_Code, Default_Print_Type, Default_Printing_List FROM ser_defaults ORDER BY Rpt_Code"))
