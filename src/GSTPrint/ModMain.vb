@@ -16,13 +16,13 @@ Public Module ModMain
         Try
             GenerateFiles()
 
-            Dim MsiDir, MsiFile, InstallPath, LogicLibPath As String
+            Dim ExtractDir, TempName, InstallPath, LogicLibPath As String
 
-            MsiDir = Path.GetTempPath
-            MsiFile = Path.GetFileNameWithoutExtension(Path.GetTempFileName)
-            MsiDir = Path.Combine(MsiDir, MsiFile)
-            If Not Directory.Exists(MsiDir) Then
-                Directory.CreateDirectory(MsiDir)
+            ExtractDir = Path.GetTempPath
+            TempName = Path.GetFileNameWithoutExtension(Path.GetTempFileName)
+            ExtractDir = Path.Combine(ExtractDir, TempName)
+            If Not Directory.Exists(ExtractDir) Then
+                Directory.CreateDirectory(ExtractDir)
             End If
             InstallPath = Registry.GetValue("HKEY_LOCAL_MACHINE\Software\CysaVia\nxeeZee", "installpath", "")
 
@@ -34,8 +34,8 @@ Public Module ModMain
             If File.Exists(LogicLibPath) Then
                 Dim fileInfo = New FileInfo(LogicLibPath)
 
-                Dim creationTime As DateTime = fileInfo.LastWriteTime
-                If creationTime < DateSerial(2017, 6, 10) Then
+                Dim lastWriteTime As DateTime = fileInfo.LastWriteTime
+                If lastWriteTime < DateSerial(2017, 6, 10) Then
                     MsgBox("Latest application update missing. Please update your application to use this patch", MsgBoxStyle.Information, "GST Patch")
                     Application.Exit()
                     Exit Sub
@@ -52,29 +52,29 @@ Public Module ModMain
                 Exit Sub
             End If
 
-            If Not Directory.Exists(MsiDir) Then
-                Directory.CreateDirectory(MsiDir)
+            If Not Directory.Exists(ExtractDir) Then
+                Directory.CreateDirectory(ExtractDir)
             End If
 
             Try
 
-                File.WriteAllBytes(Path.Combine(MsiDir, "C1.C1Zip.2.dll"), My.Resources.C1_C1Zip_2)
-                File.WriteAllBytes(Path.Combine(MsiDir, "LogicGSTPatch.zip"), My.Resources.LogicGSTPatch)
+                File.WriteAllBytes(Path.Combine(ExtractDir, "C1.C1Zip.2.dll"), My.Resources.C1_C1Zip_2)
+                File.WriteAllBytes(Path.Combine(ExtractDir, "LogicGSTPatch.zip"), My.Resources.LogicGSTPatch)
 
-                Dim asm As Assembly = Assembly.LoadFrom(Path.Combine(MsiDir, "C1.C1Zip.2.dll"))
+                Dim asm As Assembly = Assembly.LoadFrom(Path.Combine(ExtractDir, "C1.C1Zip.2.dll"))
 
-                Dim type = asm.[GetType](String.Format("{0}.{1}", "C1.C1Zip", "C1ZipFile"))
+                Dim type = asm.[GetType]("C1.C1Zip.C1ZipFile")
 
                 If (type IsNot Nothing) Then
                     ' Try to create
                     Dim obj = Activator.CreateInstance(type)
-                    obj.Open(Path.Combine(MsiDir, "LogicGSTPatch.zip"))
+                    obj.Open(Path.Combine(ExtractDir, "LogicGSTPatch.zip"))
 
                     For Each entry As Object In obj.Entries
-                        entry.Extract(Path.Combine(MsiDir, entry.FileName))
+                        entry.Extract(Path.Combine(ExtractDir, entry.FileName))
 
-                        If File.Exists(Path.Combine(MsiDir, entry.FileName)) Then
-                            File.Copy(Path.Combine(MsiDir, entry.FileName), Path.Combine(InstallPath, Path.GetFileName(entry.FileName)), True)
+                        If File.Exists(Path.Combine(ExtractDir, entry.FileName)) Then
+                            File.Copy(Path.Combine(ExtractDir, entry.FileName), Path.Combine(InstallPath, Path.GetFileName(entry.FileName)), True)
                         End If
 
 
@@ -82,10 +82,10 @@ Public Module ModMain
 
                 End If
 
-                Dim msiFullPath = Path.Combine(InstallPath, "Logic.GSTPrintingPatch.exe")
+                Dim patchExePath = Path.Combine(InstallPath, "Logic.GSTPrintingPatch.exe")
 
-                If File.Exists(msiFullPath) Then
-                    System.Diagnostics.Process.Start(msiFullPath)
+                If File.Exists(patchExePath) Then
+                    System.Diagnostics.Process.Start(patchExePath)
                 End If
 
 
@@ -145,9 +145,9 @@ Public Module ModMain
 
             For Each fName As String In Directory.GetFiles(printpath)
                 If Path.GetExtension(fName) = ".xml" Then
-                    Dim Orgin = Application.ExecutablePath
+                    Dim Origin = Application.ExecutablePath
                     Dim dest = Path.Combine(printpath, Path.GetFileNameWithoutExtension(fName) + ".exe")
-                    File.Copy(Orgin, dest, True)
+                    File.Copy(Origin, dest, True)
                 End If
             Next
 
