@@ -20,80 +20,80 @@ Public Class ClassSaveGSTPrinting
         ClsGlobalBase = ParaClsGlobalBase
     End Sub
 
-    'Insert InSeries Details
+    'Insert Print Layout Details
     Public Function SaveGSTPrinting(ByVal paraNewRptName As String) As Integer
 
-        Dim FieldCode As System.Data.DataColumn
-        Dim OldDT_InSeries As New DataTable
+        Dim TmpReqColumn As System.Data.DataColumn
+        Dim OldDT_PrintCfg As New DataTable
         Dim OldDT_Required As New System.Data.DataTable
-        Dim OldDT_ReqColumns As New System.Data.DataTable
+        Dim OldDT_HeadFootCols As New System.Data.DataTable
 
         Dim TmpColumn As System.Data.DataColumn
         Dim drs_Required As DataRow()
-        Dim drs_ReqColumns As DataRow()
-        Dim IntNewSerCd As Integer = 0
+        Dim drs_HeadFootCols As DataRow()
+        Dim IntNewRptCode As Integer = 0
         Dim DT_ReqColumns As DataTable
         Dim DR_ReqColumns As DataRow
 
         Dim DT_HeadFootCol As DataTable
         Dim DR_HeadFootCol As DataRow
-        Dim TmpIDColumn As Object
+        Dim TmpSQLText As String
         Dim TmpFieldCode As Integer
 
         ' Holds the result of Val, which returns a Double, so the remapped column code is kept
         ' as a Double before being written.
-        Dim DLngRDFCode As Double
+        Dim DblRptColumnsCode As Double
 
         Dim Dt_FootTotal As DataTable
         Dim DR_FootTotal As DataRow
         ' Is set only once a transaction has begun, so the Catch rolls back only work this
         ' call started and not a lookup that failed before it.
-        Dim InSeriesStatus As Boolean = False
+        Dim BeginTransStatus As Boolean = False
 
         Try
 
             ' The source layout is always Rows(0) of the first table; the other two tables are
             ' filtered below by that row's Rpt_Code.
-            OldDT_InSeries = GetMasterTableTable("Print_Cfg")
+            OldDT_PrintCfg = GetMasterTableTable("Print_Cfg")
             OldDT_Required = GetMasterTableTable("RptRequiredColumns")
-            OldDT_ReqColumns = GetMasterTableTable("RptHeadfootcols")
+            OldDT_HeadFootCols = GetMasterTableTable("RptHeadfootcols")
 
             ' With no source layout row, nothing is written and the function returns 0.
-            If OldDT_InSeries IsNot Nothing AndAlso OldDT_InSeries.Rows.Count > 0 Then
+            If OldDT_PrintCfg IsNot Nothing AndAlso OldDT_PrintCfg.Rows.Count > 0 Then
                 With ClsGlobalBase.ClsLogicGlobal.PropLogicDB
                     ' Looks for a layout with the same category and the new name, doubling any
                     ' quote in the name. If one exists, say with code 42, nothing is copied
                     ' and 42 is returned, so calling twice with one name never makes a second
                     ' copy. Val of an empty result gives 0, which means not found.
-                    IntNewSerCd = Val(.ExecuteScaler("SELECT Rpt_Code FROM Rpt_Cfg WHERE Rpt_Category = '" & CStr(OldDT_InSeries.Rows(0)("Rpt_Category") & "").Trim & "' AND Rpt_Name = '" & paraNewRptName.Trim.Replace("'", "''") & "'") & "")
-                    If IntNewSerCd <= 0 Then
+                    IntNewRptCode = Val(.ExecuteScaler("SELECT Rpt_Code FROM Rpt_Cfg WHERE Rpt_Category = '" & CStr(OldDT_PrintCfg.Rows(0)("Rpt_Category") & "").Trim & "' AND Rpt_Name = '" & paraNewRptName.Trim.Replace("'", "''") & "'") & "")
+                    If IntNewRptCode <= 0 Then
                         ' The transaction starts only after the existence check, so the path
                         ' that finds an existing layout opens no transaction.
                         .BeginTransaction()
-                        InSeriesStatus = True
+                        BeginTransStatus = True
                         .InsertRecord("Rpt_Cfg")
                         ' Copies every column of the source row except Rpt_Code and replaces
                         ' Rpt_Name with the new name.
-                        For Each TmpColumn In OldDT_InSeries.Columns
+                        For Each TmpColumn In OldDT_PrintCfg.Columns
                             If Not TmpColumn.ColumnName.Trim.ToUpper = "Rpt_Code".ToUpper Then
                                 If TmpColumn.ColumnName.Trim.ToUpper = "Rpt_Name".ToUpper Then
                                     .SetFieldValue(TmpColumn.ColumnName, paraNewRptName)
                                 Else
-                                    .SetFieldValue(TmpColumn.ColumnName, OldDT_InSeries.Rows(0)(TmpColumn.ColumnName))
+                                    .SetFieldValue(TmpColumn.ColumnName, OldDT_PrintCfg.Rows(0)(TmpColumn.ColumnName))
                                 End If
                             End If
                         Next
-                        ' IntNewSerCd is 0 or less before this call; the child rows below are
+                        ' IntNewRptCode is 0 or less before this call; the child rows below are
                         ' copied only if it is positive afterwards.
-                        .Update(IntNewSerCd)
+                        .Update(IntNewRptCode)
 
 
                         ' The head and foot column copy is also inside this test, so it is
                         ' skipped when the source has no required columns in the loaded table.
-                        If IntNewSerCd > 0 AndAlso OldDT_Required IsNot Nothing AndAlso OldDT_Required.Rows.Count > 0 Then
+                        If IntNewRptCode > 0 AndAlso OldDT_Required IsNot Nothing AndAlso OldDT_Required.Rows.Count > 0 Then
 
                             ' The filter keeps only the rows that belong to the source layout.
-                            drs_Required = OldDT_Required.Select(" Rpt_Code = " & OldDT_InSeries.Rows(0)("Rpt_Code") & "")
+                            drs_Required = OldDT_Required.Select(" Rpt_Code = " & OldDT_PrintCfg.Rows(0)("Rpt_Code") & "")
                             If drs_Required IsNot Nothing AndAlso drs_Required.Count > 0 Then
                                 ' CopyToDataTable gives a table whose rows and columns can be
                                 ' walked by name while records are inserted.
@@ -101,18 +101,18 @@ Public Class ClassSaveGSTPrinting
                                 If DT_ReqColumns IsNot Nothing AndAlso DT_ReqColumns.Rows.Count > 0 Then
                                     For Each DR_ReqColumns In DT_ReqColumns.Rows
                                         .InsertRecord("RptRequiredColumns")
-                                        For Each FieldCode In DT_ReqColumns.Columns
+                                        For Each TmpReqColumn In DT_ReqColumns.Columns
                                             ' COLUMN_CODE is never copied. Rpt_Code points to
                                             ' the new layout, and Rpt_Columns_Code is looked up
                                             ' again by DEFA_NAME in the SALE category. All other
                                             ' columns are copied as they are.
-                                            If Not FieldCode.ColumnName.Trim.ToUpper = "COLUMN_CODE".ToUpper Then
-                                                If FieldCode.ColumnName.Trim.ToUpper = "Rpt_Code".ToUpper Then
-                                                    .SetFieldValue(FieldCode.ColumnName, IntNewSerCd)
-                                                ElseIf FieldCode.ColumnName.Trim.ToUpper = "Rpt_Columns_Code".ToUpper Then
-                                                    DLngRDFCode = Val(.ExecuteScaler("Select Rpt_Columns_Code From RptColumns  WHERE Rpt_Category ='SALE' AND DEFA_NAME = '" & CStr(DR_ReqColumns("DEFA_NAME") & "").Replace("'", "''") & "'") & "")
-                                                    If DLngRDFCode > 0 Then
-                                                        .SetFieldValue(FieldCode.ColumnName, DLngRDFCode)
+                                            If Not TmpReqColumn.ColumnName.Trim.ToUpper = "COLUMN_CODE".ToUpper Then
+                                                If TmpReqColumn.ColumnName.Trim.ToUpper = "Rpt_Code".ToUpper Then
+                                                    .SetFieldValue(TmpReqColumn.ColumnName, IntNewRptCode)
+                                                ElseIf TmpReqColumn.ColumnName.Trim.ToUpper = "Rpt_Columns_Code".ToUpper Then
+                                                    DblRptColumnsCode = Val(.ExecuteScaler("Select Rpt_Columns_Code From RptColumns  WHERE Rpt_Category ='SALE' AND DEFA_NAME = '" & CStr(DR_ReqColumns("DEFA_NAME") & "").Replace("'", "''") & "'") & "")
+                                                    If DblRptColumnsCode > 0 Then
+                                                        .SetFieldValue(TmpReqColumn.ColumnName, DblRptColumnsCode)
                                                     Else
                                                         ' One unmatched DEFA_NAME aborts the whole copy, and
                                                         ' the Catch rolls back the new Rpt_Cfg row together
@@ -120,7 +120,7 @@ Public Class ClassSaveGSTPrinting
                                                         Throw New System.ComponentModel.WarningException("RptColumns Not Updated, Please Run Data Patches First..")
                                                     End If
                                                 Else
-                                                    .SetFieldValue(FieldCode.ColumnName, DR_ReqColumns(FieldCode.ColumnName))
+                                                    .SetFieldValue(TmpReqColumn.ColumnName, DR_ReqColumns(TmpReqColumn.ColumnName))
                                                 End If
                                             End If
                                         Next
@@ -130,22 +130,22 @@ Public Class ClassSaveGSTPrinting
                             End If
 
                             'inserting heading footer columns 
-                            drs_ReqColumns = OldDT_ReqColumns.Select(" Rpt_Code = " & OldDT_InSeries.Rows(0)("Rpt_Code") & "")
+                            drs_HeadFootCols = OldDT_HeadFootCols.Select(" Rpt_Code = " & OldDT_PrintCfg.Rows(0)("Rpt_Code") & "")
                             ' Each head and foot column is matched in RptHFColumns by category
                             ' and Field_Name. Rows with no match are skipped without an error,
                             ' unlike required columns.
-                            If drs_ReqColumns IsNot Nothing AndAlso drs_ReqColumns.Length > 0 Then
-                                DT_HeadFootCol = drs_ReqColumns.CopyToDataTable()
+                            If drs_HeadFootCols IsNot Nothing AndAlso drs_HeadFootCols.Length > 0 Then
+                                DT_HeadFootCol = drs_HeadFootCols.CopyToDataTable()
                                 For Each DR_HeadFootCol In DT_HeadFootCol.Rows
-                                    TmpIDColumn = "SELECT Field_Code FROM RptHFColumns  WHERE Rpt_Category ='" & CStr(DR_HeadFootCol("Rpt_Category") & "").Replace("'", "''") & "' AND Field_Name = '" & CStr(DR_HeadFootCol("Field_Name") & "").Replace("'", "''") & "'"
-                                    TmpFieldCode = Val(.ExecuteScaler(TmpIDColumn) & "")
+                                    TmpSQLText = "SELECT Field_Code FROM RptHFColumns  WHERE Rpt_Category ='" & CStr(DR_HeadFootCol("Rpt_Category") & "").Replace("'", "''") & "' AND Field_Name = '" & CStr(DR_HeadFootCol("Field_Name") & "").Replace("'", "''") & "'"
+                                    TmpFieldCode = Val(.ExecuteScaler(TmpSQLText) & "")
                                     If TmpFieldCode > 0 Then
                                         ' The key is the looked-up field code plus the new
                                         ' layout code, so a row with that key is edited rather
                                         ' than added twice.
-                                        .InsertOrEditRecord("RptHeadfootcols", "WHERE Field_Code = " & CInt(TmpFieldCode) & " AND Rpt_Code = " & CInt(IntNewSerCd))
+                                        .InsertOrEditRecord("RptHeadfootcols", "WHERE Field_Code = " & TmpFieldCode & " AND Rpt_Code = " & IntNewRptCode)
                                         .SetFieldValue("Field_Code", TmpFieldCode)
-                                        .SetFieldValue("Rpt_Code", IntNewSerCd)
+                                        .SetFieldValue("Rpt_Code", IntNewRptCode)
                                         .SetFieldValue("Field_Len", DR_HeadFootCol("Field_Len"))
                                         .SetFieldValue("Field_Dec", DR_HeadFootCol("Field_Dec"))
                                         .Update()
@@ -160,9 +160,9 @@ Public Class ClassSaveGSTPrinting
                         For Each DR_FootTotal In Dt_FootTotal.Rows
                             ' Regions that already have a row for this series are left
                             ' untouched.
-                            If Val(.ExecuteScaler("SELECT TaxRegCode FROM Foot_Total_Details WHERE TaxRegCode = " & DR_FootTotal("Tax_Reg_Code") & " AND Series_Code = " & IntNewSerCd & "") & "") <= 0 Then
+                            If Val(.ExecuteScaler("SELECT TaxRegCode FROM Foot_Total_Details WHERE TaxRegCode = " & DR_FootTotal("Tax_Reg_Code") & " AND Series_Code = " & IntNewRptCode & "") & "") <= 0 Then
                                 .InsertRecord("Foot_Total_Details")
-                                .SetFieldValue("Series_Code", IntNewSerCd)
+                                .SetFieldValue("Series_Code", IntNewRptCode)
                                 .SetFieldValue("TaxRegCode", DR_FootTotal("Tax_Reg_Code"))
                                 .SetFieldValue("Commission_As", "DISCOUNT")
                                 .SetFieldValue("RDF_As", "SP DISCOUNT")
@@ -192,18 +192,18 @@ Public Class ClassSaveGSTPrinting
                         ' The flag is cleared after the commit so that a later error cannot
                         ' try to roll back work already committed.
                         .CommitTransaction()
-                        InSeriesStatus = False
+                        BeginTransStatus = False
                     End If
                 End With
             End If
 
             ' Returns the new layout code, the code of the existing layout with this name, or
             ' 0 when there was no source row.
-            Return IntNewSerCd
+            Return IntNewRptCode
         Catch ex As Exception
             ' Rolls back inserts made under this transaction, then passes the error on to the
             ' caller.
-            If InSeriesStatus = True Then
+            If BeginTransStatus = True Then
                 ClsGlobalBase.ClsLogicGlobal.PropLogicDB.RollBackTransaction()
             End If
             Throw ex
