@@ -259,7 +259,7 @@ Public Class FrmGSTPrintingPatch
     Private Sub btnSavePrinting_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSavePrinting.Click
         Dim VarPrintName As String = ""
         Dim varglobal As New ClassLOGICGlobal
-        Dim vartemp As ClassGlobalBase
+        Dim varGlobalBase As ClassGlobalBase
         Dim VarSavedId As Integer = 0
         Try
             ' A second click while a save runs is ignored; Finally always clears the flag,
@@ -278,9 +278,9 @@ Public Class FrmGSTPrintingPatch
             ' saver is built on it.
             varglobal.DataPath("", "")
             varglobal.ConnectToCompany(varglobal.Cod_Code, varglobal.Financial_Year, cmbBranchSelection.SelectedValue)
-            vartemp = New ClassGlobalBase(varglobal)
+            varGlobalBase = New ClassGlobalBase(varglobal)
 
-            ClsSaveGSTPrinting = New ClassSaveGSTPrinting(vartemp)
+            ClsSaveGSTPrinting = New ClassSaveGSTPrinting(varGlobalBase)
             ' The returned id is used as the new default; only a value above zero leads on to
             ' linking series.
             VarSavedId = ClsSaveGSTPrinting.SaveGSTPrinting(txtPrintingName.Text)
